@@ -457,9 +457,9 @@ Partial Class Inventory_ReceiveFromPO_New
 
         bts.InnerHtml = "<button id=""btnSearchMaterial"" type=""button"" runat=""server"" style=""width: 100%;"" onclick=""JavaScript: newWindow = window.open( '../Inventory/SearchMaterials.aspx?Action=" & Request.QueryString("Action") & "&RequestFormID=ReceiveFromPO_New&DocumentID=" & Me.hdfDocumentID.Value & "&DocumentShopID=" & Me.hdfDocumentShopID.Value & pms_url & "', '', 'width=800,height=600,toolbar=0,location=0,directories=0,status=0,menuBar=0,scrollBars=1,resizable=1' ); newWindow.focus()"">...</button>"
 
-        Dim vrow1 As New Text.StringBuilder
-        Dim vrow2 As New Text.StringBuilder
-        Dim vfooter As New Text.StringBuilder
+        Dim vrow1 As New System.Text.StringBuilder
+        Dim vrow2 As New System.Text.StringBuilder
+        Dim vfooter As New System.Text.StringBuilder
         Dim tmpMaterialCode As String = ""
         recNo = 0
 
@@ -603,6 +603,7 @@ Partial Class Inventory_ReceiveFromPO_New
                         End If
 
                         vrow1.Append("<td>")
+                        vrow1.Append("<input type=""checkbox"" name=""chk"" value=""" & objdocData.MainDocument.DocDetailList(i).DocDetailID & """>")
                         vrow1.Append("</td>")
                         vrow1.Append("</tr>")
 
@@ -638,10 +639,14 @@ Partial Class Inventory_ReceiveFromPO_New
                         If docData.MainDocument.DocumentRefStatus = 3 Or docData.MainDocument.DocumentRefStatus = 4 Then
                             If POAmountShowType = 0 Or POAmountShowType > 1 Then
                                 vrow2.Append(" <td style=""text-align:center;"">" & (objdocData.CompareWithMaterialList(i).OriginalSmallAmount * objdocData.CompareWithMaterialList(i).MainMaterialData.UnitRatio).ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
+                                vrow2.Append(" <td style=""text-align:center;"">" & CDbl((objdocData.CompareWithMaterialList(i).OriginalSmallAmount * objdocData.CompareWithMaterialList(i).MainMaterialData.UnitRatio).ToString(formatObject.MaterialQtyFormat, InvC)) - CDbl((objdocData.CompareWithMaterialList(i).RequestSmallAmount * objdocData.CompareWithMaterialList(i).MainMaterialData.UnitRatio).ToString(formatObject.MaterialQtyFormat, InvC)) & "</td>")
+                            Else
+                                vrow2.Append(" <td style=""text-align:center;"">" & comparePOAmount & "</td>")
                             End If
 
+                        Else
+                            vrow2.Append(" <td style=""text-align:center;"">" & comparePOAmount & "</td>")
                         End If
-                        vrow2.Append(" <td style=""text-align:center;"">" & (objdocData.CompareWithMaterialList(i).OriginalSmallAmount * objdocData.CompareWithMaterialList(i).MainMaterialData.UnitRatio).ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
                         vrow2.Append("<td style=""text-align:center;"">" & objdocData.MainDocument.DocDetailList(i).Amount.ToString(formatObject.MaterialQtyFormat, InvC) + "<input name=""hdf_m_" + CStr(i) + """ type=""hidden"" id=""hdf_m_" + CStr(i) + """ value=""" + objdocData.MainDocument.DocDetailList(i).Amount.ToString(formatObject.MaterialQtyFormat, InvC) + """></td>")
                         vrow2.Append("<td style=""text-align:left;"">" & objdocData.MainDocument.DocDetailList(i).UnitName & "</td>")
                         vrow2.Append("<td style=""text-align:right;"">" & objdocData.MainDocument.DocDetailList(i).PricePerUnit.ToString(formatObject.CurrencyFormat, InvC) + "<input name=""hdf_p_" + CStr(i) + """ type=""hidden"" id=""hdf_p_" + CStr(i) + """ value=""" + objdocData.MainDocument.DocDetailList(i).PricePerUnit.ToString(formatObject.CurrencyFormat, InvC) + """></td>")
@@ -663,6 +668,7 @@ Partial Class Inventory_ReceiveFromPO_New
                         End If
 
                         vrow2.Append("<td>")
+                        vrow2.Append("<input type=""checkbox"" name=""chk"" value=""" & objdocData.MainDocument.DocDetailList(i).DocDetailID & """>")
                         vrow2.Append("</td>")
                         vrow2.Append("</tr>")
                     End If
@@ -1062,6 +1068,8 @@ Partial Class Inventory_ReceiveFromPO_New
         btnSave.Attributes("onclick") = "if (! confirm('" & msgSave & "')) return false;"
         btnDelete.Attributes("onclick") = "if (! confirm('" & msgDelete & "')) return false;"
         btnFinishDocument.Attributes("onclick") = "if (! confirm('" & msgCloseDocument & "')) return false;"
+        btnAppove.Attributes("onclick") = "if (! confirm('" & msgApprove & "')) return false;"
+        btnCancelDocment.Attributes("onclick") = "if (! confirm('" & msgCancel & "')) return false;"
 
         'hidden Amount [PO] and [รวมยอดรวม] in REceive document
         If docData.MainDocument.DocumentRefStatus = 3 Or docData.MainDocument.DocumentRefStatus = 4 Then
@@ -1697,6 +1705,44 @@ Partial Class Inventory_ReceiveFromPO_New
 
         End If
     End Sub
+
+    Protected Sub btnAppove_ServerClick(sender As Object, e As EventArgs) Handles btnAppove.ServerClick
+        Dim resultText As String = ""
+        If LoadRequestDocument(resultText) Then
+            If ApproveDocument(docData, resultText) Then
+                Response.Redirect("ReceiveFromPO_New.aspx?Action=2&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url)
+            Else
+                msgResponse.Text = resultText
+            End If
+        End If
+    End Sub
+
+    Protected Sub btnCancelDocment_ServerClick(sender As Object, e As EventArgs) Handles btnCancelDocment.ServerClick
+        Dim resultText As String = ""
+        If LoadRequestDocument(resultText) Then
+            If CancelDocment(docData, resultText) Then
+                Response.Redirect("ReceiveFromPO_New.aspx?Action=2&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url)
+            Else
+                msgResponse.Text = resultText
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Load the receipt that the page shows, found as btnSave finds it.
+    ''' </summary>
+    Function LoadRequestDocument(ByRef resultText As String) As Boolean
+        Dim docID As Integer = 0
+        Dim docShopID As Integer = 0
+        If Request.QueryString("Action") Is Nothing Or Request.QueryString("Action") = 1 Then
+            docID = hdfDocumentID.Value
+            docShopID = hdfDocumentShopID.Value
+        Else
+            docID = CInt(Request.QueryString("DocumentID"))
+            docShopID = CInt(Request.QueryString("DocumentShopID"))
+        End If
+        Return LoadNewDocument(docShopID, docID, 0, 0, resultText)
+    End Function
 
     Protected Sub ddlVendorGroup_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ddlVendorGroup.SelectedIndexChanged
         ShowVendor(CInt(ddlVendorGroup.SelectedValue), InvId)

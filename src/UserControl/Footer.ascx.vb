@@ -1,0 +1,6 @@
+''' <summary>
+''' The site's footer.
+''' </summary>
+Partial Public Class UserControl_Footer
+    Inherits System.Web.UI.UserControl
+End Class
