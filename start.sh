@@ -12,6 +12,7 @@ command -v mono >/dev/null || NEED="$NEED mono-devel"
 command -v fastcgi-mono-server4 >/dev/null || NEED="$NEED mono-fastcgi-server4"
 command -v nginx >/dev/null || NEED="$NEED nginx-light"
 command -v mariadbd >/dev/null || NEED="$NEED mariadb-server"
+command -v curl >/dev/null || NEED="$NEED curl"
 if [ -n "$NEED" ]; then
     $SUDO apt-get update -q
     DEBIAN_FRONTEND=noninteractive $SUDO apt-get install -y -q --no-install-recommends $NEED

@@ -68,10 +68,11 @@ Namespace ClsWebInventory
             End Function
 
             Public Shared Function Month(ByVal langID As Integer) As List(Of DropDownListDate_Data)
-                Dim culture As New CultureInfo(If(langID = 2, "th-TH", "en-US"))
+                Dim names As String() = CultureInfo.InvariantCulture.DateTimeFormat.MonthNames
+                If langID = 2 Then names = {"มกราคม", "กุมภาพันธ์", "มีนาคม", "เมษายน", "พฤษภาคม", "มิถุนายน", "กรกฎาคม", "สิงหาคม", "กันยายน", "ตุลาคม", "พฤศจิกายน", "ธันวาคม"}
                 Dim result As List(Of DropDownListDate_Data) = NoDate()
                 For value As Integer = 1 To 12
-                    result.Add(New DropDownListDate_Data With {.Value = value, .Text = culture.DateTimeFormat.GetMonthName(value)})
+                    result.Add(New DropDownListDate_Data With {.Value = value, .Text = names(value - 1)})
                 Next
                 Return result
             End Function
