@@ -47,15 +47,16 @@ Public Class Site
         Dim form As New List(Of KeyValuePair(Of String, String))
         For Each input As Match In Regex.Matches(Html, "<input\b[^>]*>")
             Dim type As String = Attribute(input.Value, "type")
-            If Attribute(input.Value, "name") <> "" AndAlso (type = "hidden" OrElse type = "text" OrElse (type = "checkbox" AndAlso input.Value.Contains("checked"))) Then
+            If Attribute(input.Value, "name") <> "" AndAlso Attribute(input.Value, "disabled") = "" AndAlso (type = "hidden" OrElse type = "text" OrElse (type = "checkbox" AndAlso input.Value.Contains("checked"))) Then
                 form.Add(New KeyValuePair(Of String, String)(Attribute(input.Value, "name"), Attribute(input.Value, "value")))
             End If
         Next
-        For Each list As Match In Regex.Matches(Html, "<select\b[^>]*name=""([^""]+)""[^>]*>(.*?)</select>", RegexOptions.Singleline)
+        For Each list As Match In Regex.Matches(Html, "(<select\b[^>]*>)(.*?)</select>", RegexOptions.Singleline)
+            If Attribute(list.Groups(1).Value, "disabled") <> "" Then Continue For
             Dim options As MatchCollection = Regex.Matches(list.Groups(2).Value, "<option\b[^>]*>")
             Dim chosen As Match = options.Cast(Of Match).FirstOrDefault(Function(o) o.Value.Contains("selected"))
             If chosen Is Nothing AndAlso options.Count > 0 Then chosen = options(0)
-            If chosen IsNot Nothing Then form.Add(New KeyValuePair(Of String, String)(list.Groups(1).Value, Attribute(chosen.Value, "value")))
+            If chosen IsNot Nothing Then form.Add(New KeyValuePair(Of String, String)(Attribute(list.Groups(1).Value, "name"), Attribute(chosen.Value, "value")))
         Next
         For Each area As Match In Regex.Matches(Html, "<textarea\b[^>]*name=""([^""]+)""[^>]*>\r?\n?(.*?)</textarea>", RegexOptions.Singleline)
             form.Add(New KeyValuePair(Of String, String)(area.Groups(1).Value, WebUtility.HtmlDecode(area.Groups(2).Value)))
