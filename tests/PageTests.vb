@@ -39,8 +39,21 @@ Public Class PageTests
         Assert.Equal("รวมทั้งสิ้น", thai.Text("lf5"))
         Assert.Contains("ต้องการบันทึกเอกสารนี้?", thai.Html)
         Assert.Contains(">มกราคม</option>", thai.Html)
+        ' with no working receipt the PO search window opens
+        Assert.Contains("window.open('SearchDocument.aspx?RequestFormID=ReceiveFromPO_New&DocumentTypeID=2&DocumentID=0&DocumentShopID=1&" & thai.Query & "&ROPOAction=1'", thai.Html)
         ' a staff whose role may not make receipts
         Assert.Matches("<button[^>]*id=""btnCreateDocument""[^>]*disabled=""disabled""", New Site(NewStaff(3), 1, 3).Html)
+    End Sub
+
+    <Fact>
+    Public Sub AVisitorWithoutSignInOrStaffIsSentToLogOut()
+        Dim stranger As New Net.Http.HttpClient With {.BaseAddress = New Uri(ConfigurationManager.AppSettings("SiteUrl"))}
+        Dim site As New Site(2)
+        Assert.EndsWith("/logout.aspx", stranger.GetAsync(site.Page("")).Result.RequestMessage.RequestUri.AbsolutePath)
+        For Each missing As String In {"LangID", "StaffID", "StaffRoleID"}
+            site.Open("/Inventory/ReceiveFromPO_New.aspx?" & Regex.Replace(site.Query, missing & "=\d+&?", ""))
+            Assert.EndsWith("/logout.aspx", site.Url)
+        Next
     End Sub
 
     <Fact>
@@ -52,6 +65,10 @@ Public Class PageTests
         Assert.Equal(CStr(poID), site.Text("lbDocumentRef"))
         Assert.Equal({"3", "<img src=""../Images/checkbl.gif"" />", "M003", "BD-OIL1", "Cooking Oil", "3.00", "3.00", "case 12", "620.00", "60.00", "V", "1,800.00", "1,800.00"}, RowCells(site.Html, "M003").Take(13))
         Assert.Contains("selected=""selected"" value=""1"">Siam Fresh Co.", site.Html)
+        ' Action 6 does the same
+        site.Open(site.Page("Action=6&DocumentID=" & NewPO(2, FishSauce) & "&DocumentShopID=1&DocumentStatus=2"))
+        Assert.Contains("Action=2&DocumentID=", site.Url)
+        Assert.Equal(1, RowCells(site.Html, "M002").Length \ 14)
         ' a finished PO is refused, and the reason shown
         site.Open(site.Page("Action=4&DocumentID=" & NewPO(4, Rice) & "&DocumentShopID=1&DocumentStatus=4"))
         Assert.Contains("approved or partly received", site.Text("msgResponse"))
@@ -63,8 +80,10 @@ Public Class PageTests
         Dim receiptID As Integer = NewReceipt(site, NewPO(2, Rice, FishSauce))
         Dim invoiceDate As Date = Date.Today.AddDays(-2)
         site.Click("btnSave", "txtNote", "Two boxes dented", "txtSuppliceInvoiceRef", "INV-501", "txtBeforVAT", "4,560.00", "txtIncludeVAT", "4,613.20", "txtDeliveryOther", "25.50",
-                   "RdoDues_DdlDay", CStr(invoiceDate.Day), "RdoDues_DdlMonth", CStr(invoiceDate.Month), "RdoDues_DdlYear", CStr(invoiceDate.Year))
+                   "RdoDues_DdlDay", CStr(invoiceDate.Day), "RdoDues_DdlMonth", CStr(invoiceDate.Month), "RdoDues_DdlYear", CStr(invoiceDate.Year),
+                   "RdoDocs_DdlDay", CStr(invoiceDate.AddDays(1).Day), "RdoDocs_DdlMonth", CStr(invoiceDate.AddDays(1).Month), "RdoDocs_DdlYear", CStr(invoiceDate.AddDays(1).Year))
         Assert.Contains("Action=2&DocumentID=" & receiptID, site.Url)
+        Assert.Equal(invoiceDate.AddDays(1), CDate(Scalar("SELECT DocumentDate FROM document WHERE documentid=@p0 AND shopid=1", receiptID)))
         Assert.Equal({"Working", "Two boxes dented", "INV-501", "4,560.00", "4,613.20", "25.50"},
                      {site.Text("lbDocumentStatus"), site.Text("txtNote").Trim(), Regex.Match(site.Html, "value=""([^""]*)"" name=""txtSuppliceInvoiceRef""").Groups(1).Value,
                       Regex.Match(site.Html, "value=""([^""]*)"" name=""txtBeforVAT""").Groups(1).Value, Regex.Match(site.Html, "value=""([^""]*)"" name=""txtIncludeVAT""").Groups(1).Value,
@@ -74,6 +93,11 @@ Public Class PageTests
         Assert.Equal("4,600.00", site.Text("lbSubTotal"))
         Assert.Equal("4,613.20", site.Text("lbGrandTotal"))
         Assert.Contains("Created by: </span><span>Test  Staff", site.Html)
+        ' an invoice date after today is refused with an alert
+        Dim tomorrow As Date = Date.Today.AddDays(1)
+        site.Click("btnSave", "txtNote", "Changed", "RdoDues_DdlDay", CStr(tomorrow.Day), "RdoDues_DdlMonth", CStr(tomorrow.Month), "RdoDues_DdlYear", CStr(tomorrow.Year))
+        Assert.Contains("alert('!! ตรวจสอบการเลือก InvoiceDate", site.Html)
+        Assert.Equal("Two boxes dented", Scalar("SELECT remark FROM document WHERE documentid=@p0 AND shopid=1", receiptID))
     End Sub
 
     <Fact>
@@ -93,6 +117,47 @@ Public Class PageTests
         Assert.Contains("style=""color:red;""", site.Html)
         Assert.Contains("crossbl.gif", RowCells(site.Html, "M001")(1))
         Assert.Contains("checkbl.gif", RowCells(site.Html, "M002")(1))
+        ' cancelling an edit goes back to the receipt
+        site.Open(site.Page("Action=3&ModeEdit=1&DocDetailID=" & lineID & "&DocumentID=" & receiptID & "&DocumentShopID=1"))
+        site.Click("btnCancelMaterial")
+        Assert.Contains("Action=2&DocumentID=" & receiptID & "&DocumentShopID=1&", site.Url)
+    End Sub
+
+    <Fact>
+    Public Sub AMaterialIsLookedUpByCodeInTheEditRow()
+        Dim site As New Site(NewStaff(2))
+        Dim receiptID As Integer = SavedReceipt(site, NewPO(2, Rice, CookingOil))
+        Dim lineID As Integer = CInt(Scalar("SELECT MIN(DocDetailID) FROM docdetail WHERE documentid=@p0 AND shopid=1", receiptID))
+        site.Open(site.Page("Action=3&ModeEdit=1&DocDetailID=" & lineID & "&DocumentID=" & receiptID & "&DocumentShopID=1"))
+        site.Click("txtCode", "txtCode", "M003")
+        Assert.Equal("Cooking Oil", site.Text("lbMaterialName"))
+        Assert.Matches("<option selected=""selected"" value=""3"">bottle</option>\s*<option value=""4"">case 12</option>", site.Html)
+        Assert.Contains("value=""55.00"" name=""txtPricePerUnit""", site.Html)
+        Assert.DoesNotMatch("<button[^>]*id=""btnSaveMaterial""[^>]*disabled=""disabled""", site.Html)
+        site.Click("txtCode", "txtCode", "NOPE")
+        Assert.Equal("No Data", site.Text("lbMaterialName"))
+        Assert.Matches("<button[^>]*id=""btnSaveMaterial""[^>]*disabled=""disabled""", site.Html)
+    End Sub
+
+    <Fact>
+    Public Sub TheVendorListFollowsTheVendorGroup()
+        Dim site As New Site(NewStaff(2))
+        NewReceipt(site, NewPO(2, Rice))
+        site.Click("ddlVendorGroup", "ddlVendorGroup", "2")
+        Assert.Matches("name=""ddlVendor""[^>]*>\s*<option [^>]*value=""-1"">-- Select --</option>\s*<option value=""3"">Thai Pack Ltd.</option>\s*</select>", site.Html)
+    End Sub
+
+    <Fact>
+    Public Sub SearchNewAndPrintOpenTheirWindowsWithTheReceipt()
+        Dim site As New Site(NewStaff(2))
+        Dim receiptID As Integer = SavedReceipt(site, NewPO(2, Rice))
+        Dim ids As String = "DocumentID=" & receiptID & "&DocumentShopID=1&" & site.Query
+        site.Click("btnSeachDocument")
+        Assert.Contains("window.open('SearchDocument.aspx?RequestFormID=ReceiveFromPO_New&DocumentTypeID=2&" & ids & "&ROPOAction=2'", site.Html)
+        site.Click("btnCreateDocument")
+        Assert.Contains("window.open('SearchDocument.aspx?RequestFormID=ReceiveFromPO_New&DocumentTypeID=2&" & ids & "&ROPOAction=1'", site.Html)
+        site.Click("btnPrint")
+        Assert.Contains("window.open('Report/CRReportReceivePurchase_Sysaria.aspx?" & ids & "&ROPOAction=1'", site.Html)
     End Sub
 
     <Fact>
@@ -176,6 +241,9 @@ Public Class PageTests
         ' closing the PO writes the reason into its remark
         site.Open(site.Page("Action=2&DocumentID=" & receiptID & "&DocumentShopID=1"))
         Assert.DoesNotContain("id=""btnFinishDocument"" style=""display:none;""", site.Html)
+        site.Click("", "txtNote", "", "btnFinishDocument", "Close PO")
+        Assert.Contains("alert('กรุณาระบบหมายเหตุในการปิด PO')", site.Html)
+        Assert.Equal(3, DocumentStatus(poID))
         site.Click("", "txtNote", "Supplier out of stock", "btnFinishDocument", "Close PO")
         Assert.Equal(4, DocumentStatus(poID))
         Assert.Contains("Supplier out of stock", CStr(Scalar("SELECT remark FROM document WHERE documentid=@p0 AND shopid=1", poID)))
