@@ -19,6 +19,13 @@ Public Class PageTests
         Return receiptID
     End Function
 
+    ''' <summary>Open the edit row (Action 3) of the receipt's first line; its DocDetailID.</summary>
+    Private Function EditFirstLine(ByVal site As Site, ByVal receiptID As Integer) As Integer
+        Dim lineID As Integer = CInt(Scalar("SELECT MIN(DocDetailID) FROM docdetail WHERE documentid=@p0 AND shopid=1", receiptID))
+        site.Open(site.Page("Action=3&ModeEdit=1&DocDetailID=" & lineID & "&DocumentID=" & receiptID & "&DocumentShopID=1"))
+        Return lineID
+    End Function
+
     ''' <summary>The cells of the row of this material.</summary>
     Private Function RowCells(ByVal html As String, ByVal materialCode As String) As String()
         Dim row As String = Regex.Match(html, "<tr class=""row[01]""[^>]*>((?:(?!</tr>).)*>" & materialCode & "<(?:(?!</tr>).)*)</tr>", RegexOptions.Singleline).Groups(1).Value
@@ -104,8 +111,7 @@ Public Class PageTests
     Public Sub ALineIsEditedWithinWhatMayBeReceived()
         Dim site As New Site(NewStaff(2))
         Dim receiptID As Integer = SavedReceipt(site, NewPO(2, Rice, FishSauce))
-        Dim lineID As Integer = CInt(Scalar("SELECT MIN(DocDetailID) FROM docdetail WHERE documentid=@p0 AND shopid=1", receiptID))
-        site.Open(site.Page("Action=3&ModeEdit=1&DocDetailID=" & lineID & "&DocumentID=" & receiptID & "&DocumentShopID=1"))
+        Dim lineID As Integer = EditFirstLine(site, receiptID)
         Assert.Equal("M001", site.Text("lbCode"))
         Assert.Contains("onclick=""this.disabled=true;__doPostBack(&#39;btnSaveMaterial&#39;", site.Html)
         ' up to 10 % more than the PO awaits
@@ -118,7 +124,7 @@ Public Class PageTests
         Assert.Contains("crossbl.gif", RowCells(site.Html, "M001")(1))
         Assert.Contains("checkbl.gif", RowCells(site.Html, "M002")(1))
         ' cancelling an edit goes back to the receipt
-        site.Open(site.Page("Action=3&ModeEdit=1&DocDetailID=" & lineID & "&DocumentID=" & receiptID & "&DocumentShopID=1"))
+        EditFirstLine(site, receiptID)
         site.Click("btnCancelMaterial")
         Assert.Contains("Action=2&DocumentID=" & receiptID & "&DocumentShopID=1&", site.Url)
     End Sub
@@ -127,8 +133,7 @@ Public Class PageTests
     Public Sub AMaterialIsLookedUpByCodeInTheEditRow()
         Dim site As New Site(NewStaff(2))
         Dim receiptID As Integer = SavedReceipt(site, NewPO(2, Rice, CookingOil))
-        Dim lineID As Integer = CInt(Scalar("SELECT MIN(DocDetailID) FROM docdetail WHERE documentid=@p0 AND shopid=1", receiptID))
-        site.Open(site.Page("Action=3&ModeEdit=1&DocDetailID=" & lineID & "&DocumentID=" & receiptID & "&DocumentShopID=1"))
+        EditFirstLine(site, receiptID)
         site.Click("txtCode", "txtCode", "M003")
         Assert.Equal("Cooking Oil", site.Text("lbMaterialName"))
         Assert.Matches("<option selected=""selected"" value=""3"">bottle</option>\s*<option value=""4"">case 12</option>", site.Html)
@@ -223,7 +228,6 @@ Public Class PageTests
         Dim site As New Site(NewStaff(2))
         Dim poID As Integer = NewPO(2, Rice, FishSauce, CookingOil)
         Dim firstID As Integer = SavedReceipt(site, poID)
-        Dim firstLine As Integer = CInt(Scalar("SELECT MIN(DocDetailID) FROM docdetail WHERE documentid=@p0 AND shopid=1", firstID))
         Execute("UPDATE docdetail SET UnitSmallAmount=UnitSmallAmount/Amount, Amount=1 WHERE documentid=@p0 AND shopid=1", firstID)
         site.Click("btnAppove")
         Assert.Equal(3, DocumentStatus(poID))
@@ -233,8 +237,7 @@ Public Class PageTests
         ' ordered, came before, then what comes now: before and after the edit row alike
         Dim shown As String() = RowCells(site.Html, "M003")
         Assert.Equal({"3.00", "1", "2.00"}, {shown(5), shown(6), shown(7)})
-        Dim lineID As Integer = CInt(Scalar("SELECT MIN(DocDetailID) FROM docdetail WHERE documentid=@p0 AND shopid=1", receiptID))
-        site.Open(site.Page("Action=3&ModeEdit=1&DocDetailID=" & lineID & "&DocumentID=" & receiptID & "&DocumentShopID=1"))
+        EditFirstLine(site, receiptID)
         Assert.Equal(shown.Skip(2), RowCells(site.Html, "M003").Skip(2))
         Assert.Equal({"4.00", "1.00"}, {site.Text("lbOriginalPOAmount"), site.Text("lbPOAmount")})
 
