@@ -61,6 +61,11 @@ Public Class PageTests
             site.Open("/Inventory/ReceiveFromPO_New.aspx?" & Regex.Replace(site.Query, missing & "=\d+&?", ""))
             Assert.EndsWith("/logout.aspx", site.Url)
         Next
+        ' another staff's or role's values in the address
+        For Each other As String In {site.Query.Replace("&StaffID=2&", "&StaffID=1&"), site.Query.Replace("StaffRoleID=2", "StaffRoleID=1")}
+            site.Open("/Inventory/ReceiveFromPO_New.aspx?" & other)
+            Assert.EndsWith("/logout.aspx", site.Url)
+        Next
     End Sub
 
     <Fact>
@@ -86,6 +91,10 @@ Public Class PageTests
         Dim site As New Site(NewStaff(2))
         Dim receiptID As Integer = NewReceipt(site, NewPO(2, Rice, FishSauce))
         Dim invoiceDate As Date = Date.Today.AddDays(-2)
+        ' a receipt date that does not exist is refused with an alert
+        site.Click("btnSave", "RdoDocs_DdlDay", "31", "RdoDocs_DdlMonth", "2", "RdoDocs_DdlYear", CStr(Date.Today.Year))
+        Assert.Contains("alert('!! ตรวจสอบการเลือกวันที่รับใหม่อีกครั้ง')", site.Html)
+        Assert.Equal(0, DocumentStatus(receiptID))
         site.Click("btnSave", "txtNote", "Two boxes dented", "txtSuppliceInvoiceRef", "INV-501", "txtBeforVAT", "4,560.00", "txtIncludeVAT", "4,613.20", "txtDeliveryOther", "25.50",
                    "RdoDues_DdlDay", CStr(invoiceDate.Day), "RdoDues_DdlMonth", CStr(invoiceDate.Month), "RdoDues_DdlYear", CStr(invoiceDate.Year),
                    "RdoDocs_DdlDay", CStr(invoiceDate.AddDays(1).Day), "RdoDocs_DdlMonth", CStr(invoiceDate.AddDays(1).Month), "RdoDocs_DdlYear", CStr(invoiceDate.AddDays(1).Year))
@@ -127,6 +136,15 @@ Public Class PageTests
         EditFirstLine(site, receiptID)
         site.Click("btnCancelMaterial")
         Assert.Contains("Action=2&DocumentID=" & receiptID & "&DocumentShopID=1&", site.Url)
+        ' with no more than the PO allowed, an edit within it is still saved
+        Execute("UPDATE documenttype SET CanReceiveAmountUpToPercent=0 WHERE DocumentTypeID=2")
+        Try
+            EditFirstLine(site, receiptID)
+            site.Click("btnSaveMaterial", "txtAmount", "2.00")
+            Assert.Equal(2D, CDec(Scalar("SELECT Amount FROM docdetail WHERE DocDetailID=@p0", lineID)))
+        Finally
+            Execute("UPDATE documenttype SET CanReceiveAmountUpToPercent=10 WHERE DocumentTypeID=2")
+        End Try
     End Sub
 
     <Fact>

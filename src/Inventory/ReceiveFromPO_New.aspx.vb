@@ -88,6 +88,10 @@ Partial Class Inventory_ReceiveFromPO_New
                 Response.Redirect("../logout.aspx")
             End If
 
+            If CStr(staffID) <> User.Identity.Name Or objDB.List("SELECT StaffID FROM staffs WHERE StaffID=@p0 AND StaffRoleID=@p1", objCnn, staffID, staffRoleID).Rows.Count = 0 Then
+                Response.Redirect("../logout.aspx")
+            End If
+
             pms_url = "&LangID=" & langID & "&StaffID=" & staffID & "&StaffRoleID=" & staffRoleID & "&InvenID=" & Request.QueryString("InvenID")
 
             Dim qerrorMsg As String = ""
@@ -534,7 +538,7 @@ Partial Class Inventory_ReceiveFromPO_New
                     unitNameText = objdocData.MainDocument.DocDetailList(i).UnitName
                     indexItemGroup = -1
 
-                    ddlDiscount.SelectedValue = 1
+                    isDiscount = (ddlDiscount.SelectedValue = 2)
                     hdfPricePerUnit.Value = objdocData.MainDocument.DocDetailList(i).PricePerUnit
                     hdfDiscountAmount.Value = objdocData.MainDocument.DocDetailList(i).DiscountAmount
                     hdfDiscountPercent.Value = objdocData.MainDocument.DocDetailList(i).DiscountPercent
@@ -731,6 +735,7 @@ Partial Class Inventory_ReceiveFromPO_New
                 txtCode.Text = tmpMaterialCode
                 txtAmount.Text = Amount.ToString(formatObject.MaterialQtyFormat, InvC)
                 lbMaterialName.Text = dataMaterialCollect.Item(0).MaterialName
+                ddlDiscount.SelectedValue = If(isDiscount, 2, 1)
                 lbMaterialSupplier.Text = ""
                 lbMaterialName.ForeColor = System.Drawing.Color.Black
                 txtDiscount.Text = Discount.ToString(formatObject.CurrencyFormat, InvC)
@@ -759,7 +764,7 @@ Partial Class Inventory_ReceiveFromPO_New
                         txtPricePerUnit.Text = CStr(Price)
                         lbPricePerUnitValue.Text = CStr(Price)
                         If Vat = 2 Then
-                            Total = objInv.CalculateMaterialTotalPrice(Amount, Price, Discount, isDiscount, Vat) + ((Amount * Price) - objInv.CalculateMaterialTotalPrice(Amount, Price, Discount, isDiscount, Vat))
+                            Total = objInv.CalculateMaterialTotalPrice(Amount, Price, Discount, isDiscount, Vat) + (objInv.CalculateMaterialTotalPrice(Amount, Price, Discount, isDiscount, 0) - objInv.CalculateMaterialTotalPrice(Amount, Price, Discount, isDiscount, Vat))
                         Else
                             Total = objInv.CalculateMaterialTotalPrice(Amount, Price, Discount, isDiscount, Vat)
                         End If
@@ -1654,14 +1659,21 @@ Partial Class Inventory_ReceiveFromPO_New
     Protected Sub btnSave_ServerClick(sender As Object, e As EventArgs) Handles btnSave.ServerClick
         Dim resultText As String = ""
         Dim infos As String() = New String(2) {}
-        Dim newDocumentDate As Date = New Date(CInt(RdoDocs_DdlYear.SelectedValue), CInt(RdoDocs_DdlMonth.SelectedValue), CInt(RdoDocs_DdlDay.SelectedValue))
+        Dim newDocumentDate As Date
         Dim tmpDate As Date
+        Try
+            newDocumentDate = New Date(CInt(RdoDocs_DdlYear.SelectedValue), CInt(RdoDocs_DdlMonth.SelectedValue), CInt(RdoDocs_DdlDay.SelectedValue))
+        Catch ex As Exception
+            ClientScript.RegisterStartupScript(Me.GetType(), "myalert", "alert('!! ตรวจสอบการเลือกวันที่รับใหม่อีกครั้ง');", True)
+            Exit Sub
+        End Try
 
         If CInt(RdoDues_DdlDay.SelectedValue) > -1 And CInt(RdoDues_DdlMonth.SelectedValue) > -1 And CInt(RdoDues_DdlYear.SelectedValue) > -1 Then
             Try
 
                 tmpDate = New Date(CInt(RdoDues_DdlYear.SelectedValue), CInt(RdoDues_DdlMonth.SelectedValue), CInt(RdoDues_DdlDay.SelectedValue))
             Catch ex As Exception
+                ClientScript.RegisterStartupScript(Me.GetType(), "myalert", "alert('!! ตรวจสอบการเลือก InvoiceDate ใหม่อีกครั้ง');", True)
                 Exit Sub
             End Try
         Else
@@ -1784,7 +1796,7 @@ Partial Class Inventory_ReceiveFromPO_New
                 End If
 
             ElseIf CInt(Request.QueryString("Action")) = 3 Then
-                If CDbl(hdfCanReceiveAmountUpToPercent.Value) > 0 Then
+                If CDbl(hdfCanReceiveAmountUpToPercent.Value) >= 0 Then
                     canReceiveAmount = (CDbl(hdfCanReceiveAmountUpToPercent.Value) + 100) / 100 * CDbl(hdfComparePOAmount.Value)
                     If amount > canReceiveAmount Then
                         ClientScript.RegisterStartupScript(Me.GetType(), "myalert", "alert('ระบบไม่อนุญาตให้รับสินค้าเกิน " & CStr(hdfCanReceiveAmountUpToPercent.Value) & " % ของจำนวนสั่งซื้อ');", True)
@@ -1803,7 +1815,7 @@ Partial Class Inventory_ReceiveFromPO_New
                 End If
             End If
         Catch ex As Exception
-
+            msgResponse.Text = ex.Message
         End Try
 
     End Sub
