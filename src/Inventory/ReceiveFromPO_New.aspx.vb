@@ -764,7 +764,7 @@ Partial Class Inventory_ReceiveFromPO_New
                         txtPricePerUnit.Text = CStr(Price)
                         lbPricePerUnitValue.Text = CStr(Price)
                         If Vat = 2 Then
-                            Total = objInv.CalculateMaterialTotalPrice(Amount, Price, Discount, isDiscount, Vat) + (objInv.CalculateMaterialTotalPrice(Amount, Price, Discount, isDiscount, 0) - objInv.CalculateMaterialTotalPrice(Amount, Price, Discount, isDiscount, Vat))
+                            Total = objInv.CalculateMaterialTotalPrice(Amount, Price, Discount, isDiscount, 0)
                         Else
                             Total = objInv.CalculateMaterialTotalPrice(Amount, Price, Discount, isDiscount, Vat)
                         End If
