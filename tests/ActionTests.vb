@@ -1,5 +1,5 @@
 ''' <summary>
-''' What the page's buttons do to receipts and purchase orders (POSInventoryPOROModule, part 2).
+''' What the page's buttons do to receipts and purchase orders.
 ''' </summary>
 Public Class ActionTests
     Inherits ModuleTest

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Loading a receipt: its compare data, prices and the look-ups (POSInventoryPOROModule, part 1).
+''' Loading a receipt: its compare data, prices and the look-ups.
 ''' </summary>
 Public Class LoadingTests
     Inherits ModuleTest
