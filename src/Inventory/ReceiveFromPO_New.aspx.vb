@@ -251,7 +251,6 @@ Partial Class Inventory_ReceiveFromPO_New
     Sub SetLanguage()
         Try
             'Button 
-            Dim id As Integer = 0
             Dim fileName As String = "Language02.xml"
 
             Dim path As String = Request.PhysicalApplicationPath
@@ -331,7 +330,6 @@ Partial Class Inventory_ReceiveFromPO_New
     End Sub
 
     Sub ShowReport(ByVal objdocData As POSInventoryPOROModule.DocumentWithCompareMaterial_Data, ByVal actionBy As FocusControl)
-        Dim ItemGroupLink As String = ""
         Dim sCSS As String = ""
         Dim OrderState As Integer = 0
         ' index หลัก
@@ -553,10 +551,10 @@ Partial Class Inventory_ReceiveFromPO_New
                             sCSS = " style=""color:red;"""
                         End If
                         If OrderState = 0 Then
-                            vrow1.Append("<tr class=""row1""" + ItemGroupLink + sCSS + ">")
+                            vrow1.Append("<tr class=""row1""" + sCSS + ">")
                             OrderState = 1
                         Else
-                            vrow1.Append("<tr class=""row0""" + ItemGroupLink + sCSS + ">")
+                            vrow1.Append("<tr class=""row0""" + sCSS + ">")
                             OrderState = 0
                         End If
                         vrow1.Append("<td style=""text-align:center;"">" & i + 1 & "</td>")
@@ -619,10 +617,10 @@ Partial Class Inventory_ReceiveFromPO_New
                             sCSS = " style=""color:red;"""
                         End If
                         If OrderState = 0 Then
-                            vrow2.Append("<tr class=""row1""" + ItemGroupLink + sCSS + ">")
+                            vrow2.Append("<tr class=""row1""" + sCSS + ">")
                             OrderState = 1
                         Else
-                            vrow2.Append("<tr class=""row0""" + ItemGroupLink + sCSS + ">")
+                            vrow2.Append("<tr class=""row0""" + sCSS + ">")
                             OrderState = 0
                         End If
                         vrow2.Append("<td style=""text-align:center;"">" & i + 1 & "</td>")
@@ -1212,7 +1210,6 @@ Partial Class Inventory_ReceiveFromPO_New
         Dim listMaterialUnit As New List(Of POSInventoryPOROModule.MaterialUnitForDocDetail_Data)
         Dim MsgError = ""
 
-        Dim docPrice As String = ""
         Dim tmpMaterialUnit As ListItem
 
         Dim ClickUnit As Decimal
@@ -1658,7 +1655,6 @@ Partial Class Inventory_ReceiveFromPO_New
 
     Protected Sub btnSave_ServerClick(sender As Object, e As EventArgs) Handles btnSave.ServerClick
         Dim resultText As String = ""
-        Dim infos As String() = New String(2) {}
         Dim newDocumentDate As Date
         Dim tmpDate As Date
         Try
@@ -1762,7 +1758,7 @@ Partial Class Inventory_ReceiveFromPO_New
 
     Protected Sub btnSeachDocument_ServerClick(sender As Object, e As EventArgs) Handles btnSeachDocument.ServerClick
         Dim openDocumentPOlist As String = ""
-        openDocumentPOlist = "window.open('SearchDocument.aspx?RequestFormID=ReceiveFromPO_New&DocumentTypeID=2&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url & "&ROPOAction=2','_blank','location=1,status=1,scrollbars=1,width=980,height=600')"
+        openDocumentPOlist = "window.open('SearchDocument.aspx?RequestFormID=ReceiveFromPO_New&DocumentTypeID=2&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url & "&ROPOAction=" & ROPOAction & "','_blank','location=1,status=1,scrollbars=1,width=980,height=600')"
         Me.Page.ClientScript.RegisterStartupScript(Me.GetType(), "KEY", openDocumentPOlist, True)
     End Sub
 
@@ -1829,14 +1825,10 @@ Partial Class Inventory_ReceiveFromPO_New
         Dim chkindex As String = ""
         Dim selIdx As Integer()
         Dim resultText As String = ""
-        Dim selected As String = ""
         chkindex = Request.Form("chk")
         If chkindex <> "" Then
-            selected = chkindex
-            Dim str As String
-            str = selected
-            If str.IndexOf(",") >= 0 Then
-                Dim strArray() As String = str.Split(CType(",", Char))
+            If chkindex.IndexOf(",") >= 0 Then
+                Dim strArray() As String = chkindex.Split(","c)
                 selIdx = New Integer() {}
                 For idx As Integer = 0 To strArray.Length - 1
                     ReDim Preserve selIdx(selIdx.Length)
@@ -1845,7 +1837,7 @@ Partial Class Inventory_ReceiveFromPO_New
             Else
                 selIdx = New Integer() {}
                 ReDim Preserve selIdx(selIdx.Length)
-                selIdx(selIdx.Length - 1) = CInt(selected)
+                selIdx(selIdx.Length - 1) = CInt(chkindex)
             End If
         End If
         If selIdx IsNot Nothing AndAlso selIdx.Count > 0 Then
