@@ -1159,7 +1159,6 @@ Partial Class Inventory_ReceiveFromPO_New
                 ddlVendor.Enabled = False
 
                 txtInvoice.ReadOnly = True
-                txtInvoice.ReadOnly = True
 
                 txtNote.ReadOnly = True
 
@@ -1609,8 +1608,6 @@ Partial Class Inventory_ReceiveFromPO_New
         Else
             If docData.MainDocument.DocumentDate = newDocumentDate Then
                 newDocumentDate = docData.MainDocument.DocumentDate
-            Else
-                newDocumentDate = newDocumentDate
             End If
 
             Return True
@@ -1912,11 +1909,7 @@ Partial Class Inventory_ReceiveFromPO_New
                 End If
                 objDB.sqlExecute("update document set remark='(" & MySql.Data.MySqlClient.MySqlHelper.EscapeString(RemarkRef) & " วันที่ " & Date.Now.ToString("dd-MM-yyyy HH:mm", InvC) & " ปิด PO เนื่องจาก: " & MySql.Data.MySqlClient.MySqlHelper.EscapeString(txtNote.Text.Replace("'", "")) & ")' where documentid=" & docData.MainDocument.DocumentRefID & " and shopid=" & docData.MainDocument.DocumentRefShopID, objCnn)
 
-                If docData.MainDocument.DocumentStatus = -1 Then
-                    Response.Redirect("../default.aspx?0=0" & pms_url)
-                Else
-                    Response.Redirect("../default.aspx?0=0" & pms_url)
-                End If
+                Response.Redirect("../default.aspx?0=0" & pms_url)
 
             End If
         End If
