@@ -343,12 +343,12 @@ Partial Class Inventory_ReceiveFromPO_New
         Dim foundEditRow As Boolean = False
         Dim UnitID As Integer = 0
         Dim Amount As Decimal = 0
-        Dim pOAmount As Decimal = 0
-        Dim pOroAmount As Decimal = 0
+        Dim receivedBeforeAmount As Decimal = 0
+        Dim originalPOAmount As Decimal = 0
         Dim Discount As Decimal = 0
         Dim Price As Decimal = 0
         Dim Total As Decimal = 0
-        Dim totals As Decimal = 0
+        Dim totalPO As Decimal = 0
         Dim unitNameText As String = ""
         Dim Vat As Integer = 0
         Dim isDiscount As Boolean = False
@@ -510,8 +510,8 @@ Partial Class Inventory_ReceiveFromPO_New
                     tmpMaterialCode = objdocData.MainDocument.DocDetailList(i).MaterialCode
                     UnitID = objdocData.MainDocument.DocDetailList(i).UnitID
                     Vat = objdocData.MainDocument.DocDetailList(i).MaterialVATType
-                    pOAmount = CDbl((objdocData.CompareWithMaterialList(i).OriginalSmallAmount * objdocData.CompareWithMaterialList(i).MainMaterialData.UnitRatio).ToString(formatObject.MaterialQtyFormat, InvC)) - CDbl((objdocData.CompareWithMaterialList(i).RequestSmallAmount * objdocData.CompareWithMaterialList(i).MainMaterialData.UnitRatio).ToString(formatObject.MaterialQtyFormat, InvC))
-                    pOroAmount = comparePOAmount + pOAmount
+                    receivedBeforeAmount = CDbl((objdocData.CompareWithMaterialList(i).OriginalSmallAmount * objdocData.CompareWithMaterialList(i).MainMaterialData.UnitRatio).ToString(formatObject.MaterialQtyFormat, InvC)) - CDbl((objdocData.CompareWithMaterialList(i).RequestSmallAmount * objdocData.CompareWithMaterialList(i).MainMaterialData.UnitRatio).ToString(formatObject.MaterialQtyFormat, InvC))
+                    originalPOAmount = comparePOAmount + receivedBeforeAmount
 
                     hdfComparePOAmount.Value = CStr(comparePOAmount)
 
@@ -527,10 +527,10 @@ Partial Class Inventory_ReceiveFromPO_New
                     End If
 
                     If objdocData.MainDocument.DocDetailList(i).MaterialVATType = 2 Then
-                        totals = (objdocData.MainDocument.DocDetailList(i).ReferenceProductTax + objdocData.MainDocument.DocDetailList(i).ReferenceNetPrice).ToString(formatObject.CurrencyFormat, InvC)
+                        totalPO = (objdocData.MainDocument.DocDetailList(i).ReferenceProductTax + objdocData.MainDocument.DocDetailList(i).ReferenceNetPrice).ToString(formatObject.CurrencyFormat, InvC)
                         Total = (objdocData.MainDocument.DocDetailList(i).MaterialVAT + objdocData.MainDocument.DocDetailList(i).MaterialNetPrice).ToString(formatObject.CurrencyFormat, InvC)
                     Else
-                        totals = objdocData.MainDocument.DocDetailList(i).ReferenceNetPrice.ToString(formatObject.CurrencyFormat, InvC)
+                        totalPO = objdocData.MainDocument.DocDetailList(i).ReferenceNetPrice.ToString(formatObject.CurrencyFormat, InvC)
                         Total = objdocData.MainDocument.DocDetailList(i).MaterialNetPrice.ToString(formatObject.CurrencyFormat, InvC)
                     End If
                     unitNameText = objdocData.MainDocument.DocDetailList(i).UnitName
@@ -741,10 +741,10 @@ Partial Class Inventory_ReceiveFromPO_New
                 txtDiscount.Text = Discount.ToString(formatObject.CurrencyFormat, InvC)
                 ddlVAT.SelectedValue = CStr(Vat)
                 lbCode.Text = tmpMaterialCode
-                lbOriginalPOAmount.Text = pOroAmount.ToString(formatObject.CurrencyFormat, InvC)
-                lbPOAmount.Text = pOAmount.ToString(formatObject.CurrencyFormat, InvC)
+                lbOriginalPOAmount.Text = originalPOAmount.ToString(formatObject.CurrencyFormat, InvC)
+                lbPOAmount.Text = receivedBeforeAmount.ToString(formatObject.CurrencyFormat, InvC)
                 lbDiscountValue.Text = Discount.ToString(formatObject.CurrencyFormat, InvC)
-                lbTotalPO.Text = totals.ToString(formatObject.MaterialQtyFormat, InvC)
+                lbTotalPO.Text = totalPO.ToString(formatObject.MaterialQtyFormat, InvC)
                 lbUnitNameValue.Text = unitNameText
                 Select Case Vat
                     Case 0
